@@ -23,7 +23,6 @@ Module Module1
             AllText = EDLFile.ReadToEnd()
             Delimiter = vbCrLf
             EDLItems = Split(AllText, Delimiter) '//EDLITEMS = each line by itself (1 from to pair for each line)
-            ReDim values(UBound(EDLItems))
 
             For j = 0 To UBound(EDLItems)
                 Delimiter = vbTab
@@ -31,6 +30,7 @@ Module Module1
                 ' up a cut number, because cuts are numbered by line index j.
                 If EDLItems(j) <> "" Then
                     ValueItems = Split(EDLItems(j), Delimiter)
+                    ReDim values(UBound(ValueItems))
                     For k = 0 To UBound(ValueItems)
                         ' Each field is scaled by 333667 before it is written, so a start of 1.5
                         ' becomes 500500.5.
