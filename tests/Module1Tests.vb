@@ -16,14 +16,18 @@ Public Class Module1Tests
         Return path
     End Function
 
+    ' The four lines every project starts with, naming the video beside the cut list.
+    Private Function Header(mpg As String) As String
+        Return "<Version>2" & vbCrLf & "<Filename>" & Path.Combine(Folder, mpg) & vbCrLf &
+               "<MPEG Stream Type>2" & vbCrLf & "<SyncAdjustment>0" & vbCrLf
+    End Function
+
     <Fact>
     Public Sub ConvertsOneCutList()
         Dim show = Edl("show.edl", "1.5" & vbTab & "3" & vbCrLf & vbCrLf & "2" & vbTab & "4" & vbCrLf)
         Dim project = Path.Combine(Folder, "show.VPrj")
         Assert.Contains("The file " & project & " was created.", Run(show))
-        Assert.Equal("<Version>2" & vbCrLf & "<Filename>" & Path.Combine(Folder, "show.mpg") & vbCrLf &
-                     "<MPEG Stream Type>2" & vbCrLf & "<SyncAdjustment>0" & vbCrLf &
-                     "<Cut 0>500500.5:1001001" & vbCrLf & "<Cut 2>667334:1334668" & vbCrLf, File.ReadAllText(project))
+        Assert.Equal(Header("show.mpg") & "<Cut 0>500500.5:1001001" & vbCrLf & "<Cut 2>667334:1334668" & vbCrLf, File.ReadAllText(project))
     End Sub
 
     <Fact>
@@ -32,9 +36,7 @@ Public Class Module1Tests
         Dim b = Edl("b.edl", "1.5" & vbTab & "3" & vbTab & "0" & vbCrLf)
         Dim report = Run(a, b)
         Assert.Contains("The files " & Path.Combine(Folder, "a.VPrj") & ", " & Path.Combine(Folder, "b.VPrj") & " were created.", report)
-        Assert.Equal("<Version>2" & vbCrLf & "<Filename>" & Path.Combine(Folder, "b.mpg") & vbCrLf &
-                     "<MPEG Stream Type>2" & vbCrLf & "<SyncAdjustment>0" & vbCrLf &
-                     "<Cut 0>500500.5:1001001" & vbCrLf, File.ReadAllText(Path.Combine(Folder, "b.VPrj")))
+        Assert.Equal(Header("b.mpg") & "<Cut 0>500500.5:1001001" & vbCrLf, File.ReadAllText(Path.Combine(Folder, "b.VPrj")))
     End Sub
 
     <Fact>
