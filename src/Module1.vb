@@ -1,6 +1,6 @@
 Module Module1
     Sub Main(ByVal CmdArgs() As String)
-        Dim result As String
+        Dim Result As String
         Dim values() As Double
         Dim EDLFile As IO.StreamReader
         Dim AllText, Delimiter As String
